@@ -430,7 +430,7 @@ Partial Public Class EMR_DiabeticPassport
             data = DiabeticDetails.Split("~")
             Dim a As ArrayList
             a = New ArrayList()
-            For Each str In data
+            For Each str As String In data
                 If str <> "" Then
                     a.Add(str)
                 End If
@@ -558,7 +558,7 @@ Partial Public Class EMR_DiabeticPassport
             data = DiabeticDetails.Split("~")
             Dim a As ArrayList
             a = New ArrayList()
-            For Each str In data
+            For Each str As String In data
                 If str <> "" Then
                     a.Add(str)
                 End If

@@ -4,6 +4,7 @@ Imports System.Web.UI.HtmlControls
 Namespace ASP
     Public Class emr_diabeticpassport_aspx
         Inherits Global.EMR_DiabeticPassport
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __stringResource As Object
