@@ -24,5 +24,6 @@ bash "$0" stop
 mkdir -p site/App_Data
 MONO_IOMAP=all nohup fastcgi-mono-server4 --applications=/:"$PWD/site" --socket=tcp:127.0.0.1:9000 > site/App_Data/fastcgi.log 2>&1 &
 nginx -p "$PWD/" -c host/nginx.conf
+for i in $(seq 60); do [ "$(curl -s -o /dev/null -w '%{http_code}' http://127.0.0.1:8080/Login.aspx)" = 200 ] && break; sleep 1; done
 echo "Open http://127.0.0.1:8080/EMR/DiabeticPassport.aspx?pt_no=P001&DoCode=D01&MenuName=Diabetic%20Passport&weightslno=11&Heightslno=12&bmiid=13"
 echo "(sign in with hospital code H1); stop with: bash start.sh stop"
