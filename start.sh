@@ -9,8 +9,8 @@ if [ "$1" = stop ]; then
     pkill -f fastcgi-mono-server4 || true
     exit 0
 fi
-if ! command -v fastcgi-mono-server4 >/dev/null || ! command -v nginx >/dev/null || ! command -v pg_ctlcluster >/dev/null || ! command -v csc >/dev/null; then
-    apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q mono-devel mono-fastcgi-server4 nginx-light postgresql
+if ! command -v fastcgi-mono-server4 >/dev/null || ! command -v nginx >/dev/null || ! command -v pg_ctlcluster >/dev/null || ! command -v mono >/dev/null || ! command -v curl >/dev/null; then
+    apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q mono-devel mono-fastcgi-server4 nginx-light postgresql curl
 fi
 [ -d node_modules/jquery ] || npm install --no-audit --no-fund
 cluster=$(pg_lsclusters -h | awk 'NR==1 {print $1 " " $2}')
@@ -20,7 +20,7 @@ if ! su postgres -c "psql -tAc \"SELECT 1 FROM pg_database WHERE datname = 'emr'
     PGPASSWORD=emr psql -h 127.0.0.1 -U emr -d emr -q -v ON_ERROR_STOP=1 -f sql/schema.sql -f sql/example.sql -o /dev/null
 fi
 dotnet build src/App.vbproj -v q -nologo
-bash "$0" stop
+bash start.sh stop
 mkdir -p site/App_Data
 MONO_IOMAP=all nohup fastcgi-mono-server4 --applications=/:"$PWD/site" --socket=tcp:127.0.0.1:9000 > site/App_Data/fastcgi.log 2>&1 &
 nginx -p "$PWD/" -c host/nginx.conf

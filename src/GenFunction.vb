@@ -7,6 +7,7 @@ Public Class GenFunction
         Dim context As HttpContext = HttpContext.Current
         If context.Session("HoCode") Is Nothing Then
             context.Response.Redirect("~/Login.aspx?ReturnUrl=" & HttpUtility.UrlEncode(context.Request.RawUrl), False)
+            context.Response.Flush()
             context.Response.SuppressContent = True
             context.ApplicationInstance.CompleteRequest()
         End If
