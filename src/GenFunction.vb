@@ -2,7 +2,8 @@ Imports System.Globalization
 Imports System.IO
 
 Public Class GenFunction
-    'Sends a visitor whose session holds no hospital code to the sign-in page, which returns him here.
+    'Sends a visitor whose session holds no hospital code to the sign-in page, which returns him here:
+    'the redirect goes out at once and what the page writes after it is dropped.
     Public Sub CheckSession()
         Dim context As HttpContext = HttpContext.Current
         If context.Session("HoCode") Is Nothing Then
