@@ -14,7 +14,7 @@ Friend Module TestData
         Dim rows As String()() = {New String() {"CREA", "V", Nothing}, New String() {"CREA", "F", Nothing}, New String() {"CREA", "R", Nothing}, New String() {Nothing, Nothing, "T"}}
         For i As Integer = 0 To rows.Length - 1
             ConfigSlNo(i) = Sql("INSERT INTO dp_config (dpc_type, dpn_order, dgc_desc, dpc_desc, pd_code, dpc_resulttype, dpc_fieldtype) " &
-                                                            "VALUES ('TST', 1, 'Tests', 'Row', @p0, @p1, @p2) RETURNING dpn_slno", rows(i)(0), rows(i)(1), rows(i)(2))
+                                "VALUES ('TST', 1, 'Tests', 'Row', @p0, @p1, @p2) RETURNING dpn_slno", rows(i)(0), rows(i)(1), rows(i)(2))
         Next
     End Sub
 
