@@ -200,8 +200,8 @@ Partial Public Class EMR_DiabeticPassport
                                     Dim Weight As Double = 0
                                     Dim VisitDate As DateTime
                                     VisitDate = drVisits("VisitDate")
-                                    If dtDPVitals.Select("Weight is not null and VSD_DATE='#" & gFun.GetDateString(VisitDate, "yyyy/MM/dd") & "#'", "Weight desc").Length > 0 Then
-                                        dtVSD = dtDPVitals.Select("Weight is not null and VSD_DATE='#" & gFun.GetDateString(VisitDate, "yyyy/MM/dd") & "#'", "Weight desc").CopyToDataTable
+                                    If dtDPVitals.Select("Weight is not null and VSD_DATE=#" & gFun.GetDateString(VisitDate, "yyyy/MM/dd") & "#", "Weight desc").Length > 0 Then
+                                        dtVSD = dtDPVitals.Select("Weight is not null and VSD_DATE=#" & gFun.GetDateString(VisitDate, "yyyy/MM/dd") & "#", "Weight desc").CopyToDataTable
                                     End If
                                     If dtVSD.Rows.Count > 0 Then
                                         Weight = Val(dtVSD.Rows(0)("Weight").ToString())
@@ -270,8 +270,8 @@ Partial Public Class EMR_DiabeticPassport
                             ElseIf drConfig("DPC_VITALFIELD").ToString() = "PAIN SCORE" Then
                                 VitalField = "PAINSCORE"
                             End If
-                            If dtDPVitals.Select("" & VitalField & " is not null and VSD_DATE='#" & drVisits("VisitDate") & "#'", "").Length > 0 Then
-                                drVital1 = dtDPVitals.Select("" & VitalField & " is not null and VSD_DATE='#" & drVisits("VisitDate") & "#'", "" & VitalField & " desc").CopyToDataTable
+                            If dtDPVitals.Select("" & VitalField & " is not null and VSD_DATE=#" & gFun.GetDateString(drVisits("VisitDate"), "yyyy/MM/dd") & "#", "").Length > 0 Then
+                                drVital1 = dtDPVitals.Select("" & VitalField & " is not null and VSD_DATE=#" & gFun.GetDateString(drVisits("VisitDate"), "yyyy/MM/dd") & "#", "" & VitalField & " desc").CopyToDataTable
                                 If VitalField = "Weight" Then
                                     hdnWeight.Value = Val(drVital1.Rows(0)(VitalField).ToString())
                                 End If
@@ -417,7 +417,7 @@ Partial Public Class EMR_DiabeticPassport
         End Try
 
     End Sub
-    <System.Web.Services.WebMethod()> _
+    <System.Web.Services.WebMethod(EnableSession:=True)> _
     Public Shared Function SaveDetails(ByVal paramData As Dictionary(Of String, String)) As String
         Dim gFun As New GenFunction
         Dim obj As Object
@@ -426,6 +426,9 @@ Partial Public Class EMR_DiabeticPassport
         Dim ObjResult As String
         Dim DDN_SLNO As Integer = 0
         Try
+            If HttpContext.Current.Session("HoCode") Is Nothing Then
+                Return "Session Expired"
+            End If
             Dim DiabeticDetails As String = paramData.Item("DiabeticDetails").ToString
             data = DiabeticDetails.Split("~")
             Dim a As ArrayList
@@ -536,7 +539,7 @@ Partial Public Class EMR_DiabeticPassport
                 sb.AppendLine(" </table>")
                 divDoctor.InnerHtml = sb.ToString()
             Else
-                divDetails.InnerHtml = "<div class='cssNoContent'>Diabetic Settings Not Found.</div>"
+                divDoctor.InnerHtml = "<div class='cssNoContent'>Diabetic Settings Not Found.</div>"
 
             End If
 
@@ -545,7 +548,7 @@ Partial Public Class EMR_DiabeticPassport
         End Try
 
     End Sub
-    <System.Web.Services.WebMethod()> _
+    <System.Web.Services.WebMethod(EnableSession:=True)> _
     Public Shared Function SaveDoctorSettings(ByVal paramData As Dictionary(Of String, String), docode As String) As String
         Dim gFun As New GenFunction
         Dim obj As Object
@@ -554,6 +557,9 @@ Partial Public Class EMR_DiabeticPassport
         Dim ObjResult As String
         Dim DDN_SLNO As Integer = 0
         Try
+            If HttpContext.Current.Session("HoCode") Is Nothing Then
+                Return "Session Expired"
+            End If
             Dim DiabeticDetails As String = paramData.Item("DiabeticDetails").ToString
             data = DiabeticDetails.Split("~")
             Dim a As ArrayList
