@@ -175,10 +175,10 @@ Partial Public Class EMR_DiabeticPassport
                             If dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and [bmd_date] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_date] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_date desc").Length > 0 Then
                                 If drConfig("DPC_ResultType").ToString = "V" Then
 
-                                    Dim drrdrl1 As New DataTable
+                                    Dim dtLabResult As New DataTable
                                     If dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and TSC_CHECKED in ('Y','J') and [bmd_coll] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_coll] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_coll desc").Length > 0 Then
-                                        drrdrl1 = dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and TSC_CHECKED in ('Y','J')  and [bmd_coll] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_coll] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_coll desc").CopyToDataTable
-                                        sb.AppendLine("  <td style='text-align:left;'>" & IIf(drrdrl1.Rows(0)("Tsc_Result").ToString() = "", drrdrl1.Rows(0)("Tsn_Result").ToString(), drrdrl1.Rows(0)("Tsc_Result").ToString()) & "</td>")
+                                        dtLabResult = dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and TSC_CHECKED in ('Y','J')  and [bmd_coll] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_coll] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_coll desc").CopyToDataTable
+                                        sb.AppendLine("  <td style='text-align:left;'>" & IIf(dtLabResult.Rows(0)("Tsc_Result").ToString() = "", dtLabResult.Rows(0)("Tsn_Result").ToString(), dtLabResult.Rows(0)("Tsc_Result").ToString()) & "</td>")
                                     Else
                                         sb.AppendLine("  <td style='text-align:left;'></td>")
                                     End If
@@ -208,11 +208,11 @@ Partial Public Class EMR_DiabeticPassport
 
                                     End If
                                     hdnWeight.Value = CStr(Weight)
-                                    Dim drrdrl As DataTable
-                                    drrdrl = New DataTable
+                                    Dim dtLabResult As DataTable
+                                    dtLabResult = New DataTable
                                     If dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and TSC_CHECKED in ('Y','J') and [bmd_coll] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_coll] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_coll desc").Length > 0 Then
-                                        drrdrl = dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and TSC_CHECKED in ('Y','J')  and [bmd_coll] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_coll] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_coll desc").CopyToDataTable
-                                        Dim EGFR As String = Calc_GFR(IIf(drrdrl.Rows(0)("Tsc_Result").ToString() = "", Val(drrdrl.Rows(0)("Tsn_Result").ToString()), Val(drrdrl.Rows(0)("Tsc_Result").ToString())), Val(Age), Sex, Val(Weight))
+                                        dtLabResult = dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and TSC_CHECKED in ('Y','J')  and [bmd_coll] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_coll] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_coll desc").CopyToDataTable
+                                        Dim EGFR As String = Calc_GFR(IIf(dtLabResult.Rows(0)("Tsc_Result").ToString() = "", Val(dtLabResult.Rows(0)("Tsn_Result").ToString()), Val(dtLabResult.Rows(0)("Tsc_Result").ToString())), Val(Age), Sex, Val(Weight))
                                         sb.AppendLine("  <td style='text-align:left;'   id='td_" & drConfig("DPN_SLNO").ToString & "_" & drVisits("VisitSlNo").ToString & "' >" & (EGFR) & "</td>")
                                     Else
                                         sb.AppendLine("  <td style='text-align:left;'  id='td_" & drConfig("DPN_SLNO").ToString & "_" & drVisits("VisitSlNo").ToString & "'></td>")
@@ -224,7 +224,7 @@ Partial Public Class EMR_DiabeticPassport
                                 sb.AppendLine("  <td style='text-align:left;' id='td_" & drConfig("DPN_SLNO").ToString & "_" & drVisits("VisitSlNo").ToString & "'></td>")
                             End If
                         ElseIf IsDBNull(drConfig("DPC_VITALFIELD")) = False Then
-                            Dim drVital1 As New DataTable
+                            Dim dtVital As New DataTable
                             Dim VitalField As String
                             VitalField = ""
                             If drConfig("DPC_VITALFIELD").ToString() = "Temperature" Then
@@ -271,23 +271,23 @@ Partial Public Class EMR_DiabeticPassport
                                 VitalField = "PAINSCORE"
                             End If
                             If dtDPVitals.Select("" & VitalField & " is not null and VSD_DATE=#" & gFun.GetDateString(drVisits("VisitDate"), "yyyy/MM/dd") & "#", "").Length > 0 Then
-                                drVital1 = dtDPVitals.Select("" & VitalField & " is not null and VSD_DATE=#" & gFun.GetDateString(drVisits("VisitDate"), "yyyy/MM/dd") & "#", "" & VitalField & " desc").CopyToDataTable
+                                dtVital = dtDPVitals.Select("" & VitalField & " is not null and VSD_DATE=#" & gFun.GetDateString(drVisits("VisitDate"), "yyyy/MM/dd") & "#", "" & VitalField & " desc").CopyToDataTable
                                 If VitalField = "Weight" Then
-                                    hdnWeight.Value = Val(drVital1.Rows(0)(VitalField).ToString())
+                                    hdnWeight.Value = Val(dtVital.Rows(0)(VitalField).ToString())
                                 End If
                                 If VitalField = "BMI" Then
-                                    sb.AppendLine("  <td style='text-align:left;'>" & IIf(Val(drVital1.Rows(0)(VitalField).ToString()) = 0, "", drVital1.Rows(0)(VitalField).ToString()) & "</td>")
+                                    sb.AppendLine("  <td style='text-align:left;'>" & IIf(Val(dtVital.Rows(0)(VitalField).ToString()) = 0, "", dtVital.Rows(0)(VitalField).ToString()) & "</td>")
                                 ElseIf VitalField = "SBP" Or VitalField = "DBP" Then
-                                    If Val(drVital1.Rows(0)("SBP").ToString) > 0 Or Val(drVital1.Rows(0)("DBP").ToString) > 0 Then
-                                        sb.AppendLine("  <td style='text-align:left;'>" & drVital1.Rows(0)("SBP").ToString & "/" & drVital1.Rows(0)("DBP").ToString & "</td>")
+                                    If Val(dtVital.Rows(0)("SBP").ToString) > 0 Or Val(dtVital.Rows(0)("DBP").ToString) > 0 Then
+                                        sb.AppendLine("  <td style='text-align:left;'>" & dtVital.Rows(0)("SBP").ToString & "/" & dtVital.Rows(0)("DBP").ToString & "</td>")
                                     Else
                                         sb.AppendLine("  <td style='text-align:left;'></td>")
                                     End If
                                 Else
                                     If drConfig("DPC_ResultType").ToString = "V" Then
-                                        sb.AppendLine("  <td style='text-align:left;'>" & (drVital1.Rows(0)(VitalField).ToString()) & "</td>")
+                                        sb.AppendLine("  <td style='text-align:left;'>" & (dtVital.Rows(0)(VitalField).ToString()) & "</td>")
                                     Else
-                                        If Val(drVital1.Rows(0)(VitalField).ToString()) > 0 And VitalField <> "BMI" Then
+                                        If Val(dtVital.Rows(0)(VitalField).ToString()) > 0 And VitalField <> "BMI" Then
                                             sb.AppendLine("  <td style='text-align:left;'><span class='checkmark'><div class='checkmark_stem'></div><div class='checkmark_tick'></div></span></td>")
                                         Else
                                             sb.AppendLine("  <td style='text-align:left;'></td>")
@@ -300,16 +300,16 @@ Partial Public Class EMR_DiabeticPassport
                         ElseIf IsDBNull(drConfig("DPC_FIELDTYPE")) = False Then
                             If drConfig("DPC_FIELDTYPE").ToString = "T" Then
                                 Dim txtvalue As String
-                                Dim slNo1 As Integer
+                                Dim ddnSlNo As Integer
 
                                 txtvalue = ""
-                                slNo1 = 0
+                                ddnSlNo = 0
 
                                 If dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "").Length > 0 Then
                                     txtvalue = dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDC_TEXTVALUE").ToString()
-                                    slNo1 = Val(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDN_SLNO").ToString())
+                                    ddnSlNo = Val(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDN_SLNO").ToString())
                                 End If
-                                sb.AppendLine("  <td style='text-align:left;'><input type='text' max-length='500' " & ReadOnlyStatus & " value='" & HttpUtility.HtmlEncode(txtvalue) & "' data-ddnslno='" & slNo1 & "'")
+                                sb.AppendLine("  <td style='text-align:left;'><input type='text' max-length='500' " & ReadOnlyStatus & " value='" & HttpUtility.HtmlEncode(txtvalue) & "' data-ddnslno='" & ddnSlNo & "'")
 
                                 sb.AppendLine("   data-slno='" & drConfig("DPN_SLNO").ToString & "' data-visitslno='" & drVisits("VisitSlNo").ToString & "' ")
                                 sb.AppendLine(" data-docode='" & drVisits("DoCODE").ToString & "' data-type='" & drConfig("DPC_FIELDTYPE").ToString & "' ")
@@ -317,32 +317,32 @@ Partial Public Class EMR_DiabeticPassport
 
                             ElseIf drConfig("DPC_FIELDTYPE").ToString = "F" Then
                                 Dim txtvalue As String
-                                Dim slNo1 As Integer
+                                Dim ddnSlNo As Integer
 
                                 txtvalue = ""
-                                slNo1 = 0
+                                ddnSlNo = 0
 
                                 If dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "").Length > 0 Then
                                     txtvalue = dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDC_TEXTVALUE").ToString()
-                                    slNo1 = Val(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDN_SLNO").ToString())
+                                    ddnSlNo = Val(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDN_SLNO").ToString())
                                 End If
 
-                                sb.AppendLine("  <td style='text-align:left;'><textarea max-length='3000' " & ReadOnlyStatus & "  data-ddnslno='" & slNo1 & "'")
+                                sb.AppendLine("  <td style='text-align:left;'><textarea max-length='3000' " & ReadOnlyStatus & "  data-ddnslno='" & ddnSlNo & "'")
                                 sb.AppendLine("   data-slno='" & drConfig("DPN_SLNO").ToString & "' data-visitslno='" & drVisits("VisitSlNo").ToString & "' ")
                                 sb.AppendLine(" data-docode='" & drVisits("DoCODE").ToString & "' data-type='" & drConfig("DPC_FIELDTYPE").ToString & "' ")
                                 sb.AppendLine(" id='txt_" & drConfig("DPN_SLNO").ToString() & "_" & drVisits("VisitSlNo").ToString & "' class='txtField txtareafield' style='height:100px;' >" & HttpUtility.HtmlEncode(txtvalue) & "</textarea></td>")
                             ElseIf drConfig("DPC_FIELDTYPE").ToString = "D" Then
                                 Dim txtvalue As String
-                                Dim slNo1 As Integer
+                                Dim ddnSlNo As Integer
                                 txtvalue = ""
-                                slNo1 = 0
+                                ddnSlNo = 0
                                 If dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "").Length > 0 Then
                                     If IsDBNull(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDD_DATEVALUE")) = False Then
                                         txtvalue = gFun.GetDateString(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDD_DATEVALUE"), "dd/MM/yyyy")
-                                        slNo1 = Val(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDN_SLNO").ToString())
+                                        ddnSlNo = Val(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDN_SLNO").ToString())
                                     End If
                                 End If
-                                sb.AppendLine("  <td style='text-align:left;'><input type='text' " & ReadOnlyStatus & " value='" & HttpUtility.HtmlEncode(txtvalue) & "' data-ddnslno='" & slNo1 & "' ")
+                                sb.AppendLine("  <td style='text-align:left;'><input type='text' " & ReadOnlyStatus & " value='" & HttpUtility.HtmlEncode(txtvalue) & "' data-ddnslno='" & ddnSlNo & "' ")
                                 sb.AppendLine("  data-slno='" & drConfig("DPN_SLNO").ToString & "' data-visitslno='" & drVisits("VisitSlNo").ToString & "' ")
                                 sb.AppendLine("  data-docode='" & drVisits("DoCODE").ToString & "' data-type='" & drConfig("DPC_FIELDTYPE").ToString & "' ")
                                 sb.AppendLine("  id='txt_" & drConfig("DPN_SLNO").ToString() & "_" & drVisits("VisitSlNo").ToString & "' readonly class='clsdatepicker txtField'  />")
@@ -350,33 +350,33 @@ Partial Public Class EMR_DiabeticPassport
 
                             ElseIf drConfig("DPC_FIELDTYPE").ToString = "C" Then
                                 Dim txtvalue As String
-                                Dim slNo1 As Integer
+                                Dim ddnSlNo As Integer
                                 Dim chk As String
                                 txtvalue = ""
-                                slNo1 = 0
+                                ddnSlNo = 0
                                 chk = ""
                                 If dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "").Length > 0 Then
                                     If dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDC_TEXTVALUE").ToString() = "Y" Then
                                         chk = "checked='checked'"
                                     End If
 
-                                    slNo1 = Val(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDN_SLNO").ToString())
+                                    ddnSlNo = Val(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDN_SLNO").ToString())
                                 End If
-                                sb.AppendLine("  <td style='text-align:left;'><input type='checkbox' " & chk & " " & ReadOnlyStatus & " data-ddnslno='" & slNo1 & "'")
+                                sb.AppendLine("  <td style='text-align:left;'><input type='checkbox' " & chk & " " & ReadOnlyStatus & " data-ddnslno='" & ddnSlNo & "'")
                                 sb.AppendLine("   data-slno='" & drConfig("DPN_SLNO").ToString & "' data-visitslno='" & drVisits("VisitSlNo").ToString & "' ")
                                 sb.AppendLine(" data-docode='" & drVisits("DoCODE").ToString & "' data-type='" & drConfig("DPC_FIELDTYPE").ToString & "' ")
                                 sb.AppendLine(" id='txt_" & drConfig("DPN_SLNO").ToString() & "_" & drVisits("VisitSlNo").ToString & "' class='txtField' /></td>")
                             ElseIf drConfig("DPC_FIELDTYPE").ToString = "L" Then
                                 Dim txtvalue As String
-                                Dim slNo1 As Integer
+                                Dim ddnSlNo As Integer
                                 Dim DropdownData() As String
                                 txtvalue = ""
-                                slNo1 = 0
+                                ddnSlNo = 0
                                 If dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "").Length > 0 Then
                                     txtvalue = dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDC_TEXTVALUE").ToString()
-                                    slNo1 = Val(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDN_SLNO").ToString())
+                                    ddnSlNo = Val(dtDiabeticPassport.Select("VSC_SLNO='" & drVisits("VisitSlNo").ToString & "' and DPN_SLNO=" & Val(drConfig("DPN_SLNO").ToString) & "", "")(0)("DDN_SLNO").ToString())
                                 End If
-                                sb.AppendLine("  <td style='text-align:left;'><select " & ReadOnlyStatus & " data-ddnslno='" & slNo1 & "'")
+                                sb.AppendLine("  <td style='text-align:left;'><select " & ReadOnlyStatus & " data-ddnslno='" & ddnSlNo & "'")
 
                                 sb.AppendLine("   data-slno='" & drConfig("DPN_SLNO").ToString & "' data-visitslno='" & drVisits("VisitSlNo").ToString & "' ")
                                 sb.AppendLine(" data-docode='" & drVisits("DoCODE").ToString & "' data-type='" & drConfig("DPC_FIELDTYPE").ToString & "' ")
@@ -431,15 +431,15 @@ Partial Public Class EMR_DiabeticPassport
             End If
             Dim DiabeticDetails As String = paramData.Item("DiabeticDetails").ToString
             data = DiabeticDetails.Split("~")
-            Dim a As ArrayList
-            a = New ArrayList()
+            Dim records As ArrayList
+            records = New ArrayList()
             For Each str As String In data
                 If str <> "" Then
-                    a.Add(str)
+                    records.Add(str)
                 End If
             Next
             Dim icount As Integer
-            For Each p In a
+            For Each p In records
                 icount = icount + 1
 
                 Dim firstChar As String
@@ -503,7 +503,7 @@ Partial Public Class EMR_DiabeticPassport
         Dim drDoc As DataRow
         Dim objDrBL As Cylaza.Mediware.CAS.Domain.DoctorBLL
         Dim objSettings As Cylaza.Mediware.CAS.Domain.SettingsBLL
-        Dim objreturnInt As Integer
+        Dim SlNo As Integer
 
         Try
 
@@ -521,16 +521,16 @@ Partial Public Class EMR_DiabeticPassport
                 sb.AppendLine(" </tr>")
                 sb.AppendLine("</thead>")
                 sb.AppendLine("<tbody>")
-                objreturnInt = 0
+                SlNo = 0
                 For Each drDoc In dtDoctors.Rows
-                    objreturnInt = objreturnInt + 1
+                    SlNo = SlNo + 1
                     sb.AppendLine(" <tr>")
-                    sb.AppendLine("  <td>" & objreturnInt & "</td>")
+                    sb.AppendLine("  <td>" & SlNo & "</td>")
                     sb.AppendLine("  <td>" & HttpUtility.HtmlEncode(drDoc("DocName").ToString()) & "</td>")
                     If dtDoctorSettings.Select("DO_CODE='" & drDoc("DoCode") & "'", "").Length > 0 Then
-                        sb.AppendLine("  <td><input type='checkbox' id='chkDoctor" & objreturnInt & "' checked='checked' class='chkDoctor' data-docode='" & drDoc("DoCode") & "' /></td>")
+                        sb.AppendLine("  <td><input type='checkbox' id='chkDoctor" & SlNo & "' checked='checked' class='chkDoctor' data-docode='" & drDoc("DoCode") & "' /></td>")
                     Else
-                        sb.AppendLine("  <td><input type='checkbox' id='chkDoctor" & objreturnInt & "' class='chkDoctor' data-docode='" & drDoc("DoCode") & "' /></td>")
+                        sb.AppendLine("  <td><input type='checkbox' id='chkDoctor" & SlNo & "' class='chkDoctor' data-docode='" & drDoc("DoCode") & "' /></td>")
                     End If
 
                     sb.AppendLine(" </tr>")
@@ -562,15 +562,15 @@ Partial Public Class EMR_DiabeticPassport
             End If
             Dim DiabeticDetails As String = paramData.Item("DiabeticDetails").ToString
             data = DiabeticDetails.Split("~")
-            Dim a As ArrayList
-            a = New ArrayList()
+            Dim records As ArrayList
+            records = New ArrayList()
             For Each str As String In data
                 If str <> "" Then
-                    a.Add(str)
+                    records.Add(str)
                 End If
             Next
             Dim icount As Integer
-            For Each p In a
+            For Each p In records
                 icount = icount + 1
 
                 Dim firstChar As String
