@@ -51,7 +51,6 @@ Partial Public Class EMR_DiabeticPassport
         Try
             objOpConsultBLL = New Cylaza.Mediware.CAS.Domain.OpConsultBLL
             objLabResults = New Cylaza.Mediware.CAS.Domain.LabResultBLL
-            dtDiabeticConfig = New DataTable
             objSettings = New Cylaza.Mediware.CAS.Domain.SettingsBLL
             objVitals = New Cylaza.Mediware.CAS.Domain.VitalsBLL
             If Len(Request("Type")) > 0 Then
@@ -62,7 +61,6 @@ Partial Public Class EMR_DiabeticPassport
             Dg_Desc = ""
             dtDPLabResults = New DataTable
             dtDPVitals = New DataTable
-            dtPatProfile = New DataTable
             Doctor = ""
 
             objPatBL = New Cylaza.Mediware.CAS.Domain.PatientBLL
@@ -209,7 +207,6 @@ Partial Public Class EMR_DiabeticPassport
                                     End If
                                     hdnWeight.Value = CStr(Weight)
                                     Dim dtLabResult As DataTable
-                                    dtLabResult = New DataTable
                                     If dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and TSC_CHECKED in ('Y','J') and [bmd_coll] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_coll] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_coll desc").Length > 0 Then
                                         dtLabResult = dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and TSC_CHECKED in ('Y','J')  and [bmd_coll] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_coll] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_coll desc").CopyToDataTable
                                         Dim EGFR As String = Calc_GFR(IIf(dtLabResult.Rows(0)("Tsc_Result").ToString() = "", Val(dtLabResult.Rows(0)("Tsn_Result").ToString()), Val(dtLabResult.Rows(0)("Tsc_Result").ToString())), Val(Age), Sex, Val(Weight))
@@ -270,8 +267,8 @@ Partial Public Class EMR_DiabeticPassport
                             ElseIf drConfig("DPC_VITALFIELD").ToString() = "PAIN SCORE" Then
                                 VitalField = "PAINSCORE"
                             End If
-                            If dtDPVitals.Select("" & VitalField & " is not null and VSD_DATE=#" & gFun.GetDateString(drVisits("VisitDate"), "yyyy/MM/dd") & "#", "").Length > 0 Then
-                                dtVital = dtDPVitals.Select("" & VitalField & " is not null and VSD_DATE=#" & gFun.GetDateString(drVisits("VisitDate"), "yyyy/MM/dd") & "#", "" & VitalField & " desc").CopyToDataTable
+                            If dtDPVitals.Select(VitalField & " is not null and VSD_DATE=#" & gFun.GetDateString(drVisits("VisitDate"), "yyyy/MM/dd") & "#", "").Length > 0 Then
+                                dtVital = dtDPVitals.Select(VitalField & " is not null and VSD_DATE=#" & gFun.GetDateString(drVisits("VisitDate"), "yyyy/MM/dd") & "#", VitalField & " desc").CopyToDataTable
                                 If VitalField = "Weight" Then
                                     hdnWeight.Value = Val(dtVital.Rows(0)(VitalField).ToString())
                                 End If
@@ -438,10 +435,7 @@ Partial Public Class EMR_DiabeticPassport
                     records.Add(str)
                 End If
             Next
-            Dim icount As Integer
             For Each p In records
-                icount = icount + 1
-
                 Dim firstChar As String
                 firstChar = p.ToString().Substring(0, 1)
 
@@ -474,7 +468,6 @@ Partial Public Class EMR_DiabeticPassport
                 DDN_SLNO = lodata(6)
                 listDPDetails.Add(objDiabeticPassport)
             Next
-            obj = New Object
             obj = New Cylaza.Mediware.CAS.Domain.OpConsultBLL().SaveDiabeticPassportDetails(listDPDetails, DDN_SLNO)
 
             If TypeOf obj Is Boolean Then
@@ -499,7 +492,7 @@ Partial Public Class EMR_DiabeticPassport
     Public Sub LoadDoctors()
         Dim gFun As New GenFunction
         Dim sb As New Text.StringBuilder
-        Dim dtDoctors, dtDoctorSettings, dtDoc1 As New DataTable
+        Dim dtDoctors, dtDoctorSettings As New DataTable
         Dim drDoc As DataRow
         Dim objDrBL As Cylaza.Mediware.CAS.Domain.DoctorBLL
         Dim objSettings As Cylaza.Mediware.CAS.Domain.SettingsBLL
@@ -555,7 +548,6 @@ Partial Public Class EMR_DiabeticPassport
         Dim data() As String
         Dim listDPDetails As New List(Of Cylaza.Mediware.CAS.Core.DisbeticPassportDetails)
         Dim ObjResult As String
-        Dim DDN_SLNO As Integer = 0
         Try
             If HttpContext.Current.Session("HoCode") Is Nothing Then
                 Return "Session Expired"
@@ -569,10 +561,7 @@ Partial Public Class EMR_DiabeticPassport
                     records.Add(str)
                 End If
             Next
-            Dim icount As Integer
             For Each p In records
-                icount = icount + 1
-
                 Dim firstChar As String
                 firstChar = p.ToString().Substring(0, 1)
 
@@ -586,7 +575,6 @@ Partial Public Class EMR_DiabeticPassport
                 objDiabeticPassport.DO_CODE = lodata(0)
                 listDPDetails.Add(objDiabeticPassport)
             Next
-            obj = New Object
             obj = New Cylaza.Mediware.CAS.Domain.SettingsBLL().SaveDiabeticPassportDoctor(listDPDetails, docode)
 
             If TypeOf obj Is Boolean Then
