@@ -173,7 +173,7 @@ Partial Public Class EMR_DiabeticPassport
                             If dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and [bmd_date] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_date] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_date desc").Length > 0 Then
                                 If drConfig("DPC_ResultType").ToString = "V" Then
 
-                                    Dim dtLabResult As New DataTable
+                                    Dim dtLabResult As DataTable
                                     If dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and TSC_CHECKED in ('Y','J') and [bmd_coll] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_coll] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_coll desc").Length > 0 Then
                                         dtLabResult = dtDPLabResults.Select("(pd_code='" & drConfig("pd_code") & "' or tsc_pdcodesub='" & drConfig("pd_code") & "') and TSC_CHECKED in ('Y','J')  and [bmd_coll] >= #" & gFun.GetDateString(VisitStartDate, "yyyy/MM/dd hh:mm:ss tt") & "# AND [bmd_coll] <= #" & gFun.GetDateString(VisitEndDate, "yyyy/MM/dd hh:mm:ss tt") & "# ", "bmd_coll desc").CopyToDataTable
                                         sb.AppendLine("  <td style='text-align:left;'>" & IIf(dtLabResult.Rows(0)("Tsc_Result").ToString() = "", dtLabResult.Rows(0)("Tsn_Result").ToString(), dtLabResult.Rows(0)("Tsc_Result").ToString()) & "</td>")
@@ -221,7 +221,7 @@ Partial Public Class EMR_DiabeticPassport
                                 sb.AppendLine("  <td style='text-align:left;' id='td_" & drConfig("DPN_SLNO").ToString & "_" & drVisits("VisitSlNo").ToString & "'></td>")
                             End If
                         ElseIf IsDBNull(drConfig("DPC_VITALFIELD")) = False Then
-                            Dim dtVital As New DataTable
+                            Dim dtVital As DataTable
                             Dim VitalField As String
                             VitalField = ""
                             If drConfig("DPC_VITALFIELD").ToString() = "Temperature" Then
